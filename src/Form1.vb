@@ -123,29 +123,31 @@ Public Class Form1
 
         byteStr = AnsiString("$00M")
 
-        ' If slotCount is 0 the loop body never runs and every slot is hidden.
-        For slot = 1 To CByte(slotCount)
-            ModuleExist(slot - 1) = pac_ModuleExists(moduleHandle, slot)
+        Try
+            ' If slotCount is 0 the loop body never runs and every slot is hidden.
+            For slot = 1 To CByte(slotCount)
+                ModuleExist(slot - 1) = pac_ModuleExists(moduleHandle, slot)
 
-            If ModuleExist(slot - 1) = True Then
-                ret = pac_GetModuleName(slot, ModuleName(slot - 1))
-                ' A return of 255 falls back to querying the module over the serial port after
-                ' selecting its slot.
-                If ret = 255 Then
-                    pac_ChangeSlot(slot)
-                    uart_SendCmd(uart, byteStr, getString)
-                    name = WideString(getString)
-                    ModuleName(slot - 1) = name.Substring(3)                ' Reply $00000MJ34-504 string, discard the first 3 characters.
+                If ModuleExist(slot - 1) = True Then
+                    ret = pac_GetModuleName(slot, ModuleName(slot - 1))
+                    ' A return of 255 falls back to querying the module over the serial port after
+                    ' selecting its slot.
+                    If ret = 255 Then
+                        pac_ChangeSlot(slot)
+                        uart_SendCmd(uart, byteStr, getString)
+                        name = WideString(getString)
+                        ModuleName(slot - 1) = name.Substring(Math.Min(3, name.Length))  ' Reply $00000MJ34-504 string, discard the first 3 characters; a shorter or empty reply leaves no name.
+                    End If
+                Else
+                    ' Clears the name left from an earlier run when a module is no longer present.
+                    ModuleName(slot - 1) = ""
                 End If
-            Else
-                ' Clears the name left from an earlier run when a module is no longer present.
-                ModuleName(slot - 1) = ""
-            End If
-            lbmoduleName(slot - 1).Text = ModuleName(slot - 1)
+                lbmoduleName(slot - 1).Text = ModuleName(slot - 1)
 
-        Next
-
-        uart_Close(uart)
+            Next
+        Finally
+            uart_Close(uart)
+        End Try
 
         ' Name labels go above the modules, slot labels below.
         printModuleNameLabels(startX + 165 + GAP_SLOT, startY - GAP_MODULE_LABEL)

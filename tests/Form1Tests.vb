@@ -35,11 +35,12 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub StartNamesEachSlotAndHidesThoseBeyondTheCount()
-        Using form As Diagnostic.Form1 = ShowForm("A1-100" & vbLf & vbLf & "serial B2-200" & vbLf)
+        Using form As Diagnostic.Form1 = ShowForm("A1-100" & vbLf & vbLf & "serial B2-200" & vbLf & "serial" & vbLf)
             AssertSlot(form, 1, "A1-100", "moduleImage")
             AssertSlot(form, 2, "", "emptyImage")
             AssertSlot(form, 3, "B2-200", "moduleImage")
-            AssertHiddenFrom(form, 4)
+            AssertSlot(form, 4, "", "moduleImage")
+            AssertHiddenFrom(form, 5)
         End Using
     End Sub
 

@@ -1,7 +1,8 @@
 ' Stand-in for the controller SDK's XPacNET.XPac, which can't be had here: a plain device stand-in,
 ' not the SDK. It answers from a backplane description, the text file named by XPAC_BACKPLANE,
 ' read afresh on each call: one line a slot, slot 1 first; an empty line is an empty slot, a line
-' holding a name is a module the SDK names, and "serial NAME" a module named only over the serial port.
+' holding a name is a module the SDK names, and "serial NAME" a module named only over the serial port
+' ("serial" alone: one that gives no answer there).
 Public Class XPac
     Private Shared selectedSlot As Byte
 
@@ -26,7 +27,7 @@ Public Class XPac
     ' Returns 0 with the module's name, or 255 (name left as it was) when only the serial port knows it.
     Public Shared Function pac_GetModuleName(ByVal slot As Byte, ByRef name As String) As Integer
         Dim line As String = SlotLine(slot)
-        If line.StartsWith("serial ") Then Return 255
+        If (line & " ").StartsWith("serial ") Then Return 255
         name = line
         Return 0
     End Function
@@ -42,13 +43,15 @@ Public Class XPac
     Public Shared Sub uart_Close(ByVal hPort As IntPtr)
     End Sub
 
-    ' To "$AAM" writes "!AA" and the selected slot's module name, NUL-terminated; any other command gets no reply.
+    ' To "$AAM" writes "!AA" and the selected slot's module name, NUL-terminated, or nothing for a module
+    ' that gives no answer; any other command gets no reply.
     Public Shared Sub uart_SendCmd(ByVal hPort As IntPtr, ByVal cmd As Byte(), ByVal result As Byte())
         Dim command As String = WideString(cmd)
         If command.Length <> 4 OrElse command(0) <> "$"c OrElse command(3) <> "M"c Then Return
         Dim name As String = SlotLine(selectedSlot)
-        If name.StartsWith("serial ") Then name = name.Substring(7).Trim()
+        If (name & " ").StartsWith("serial ") Then name = name.Substring(6).Trim()
         Array.Clear(result, 0, result.Length)
+        If name = "" Then Return
         Dim reply As Byte() = AnsiString("!" & command.Substring(1, 2) & name)
         Array.Copy(reply, result, Math.Min(reply.Length, result.Length - 1))
     End Sub
