@@ -125,7 +125,7 @@ Public Class Form1
 
         Try
             ' If slotCount is 0 the loop body never runs and every slot is hidden.
-            For slot = 1 To CByte(slotCount)
+            For slot = 1 To slotCount
                 ModuleExist(slot - 1) = pac_ModuleExists(moduleHandle, slot)
 
                 If ModuleExist(slot - 1) = True Then
